@@ -54,6 +54,27 @@ Public Module FormTestHelpers
         End While
     End Sub
 
+    ''' <summary>
+    ''' Runs action, then pumps until done; every message box shown meanwhile, on this thread or on
+    ''' a worker's, is closed. Gives the texts of the message boxes.
+    ''' </summary>
+    Public Function AnswerMessageBoxes(action As Action, done As Func(Of Boolean)) As List(Of String)
+        Dim texts As New List(Of String)
+        Using timer As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Tag Is Nothing).ToList()
+                                           box.Tag = "answered"
+                                           texts.Add(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                                           box.BeginInvoke(New MethodInvoker(AddressOf box.Close))
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+            PumpUntil(done)
+        End Using
+        Return texts
+    End Function
+
     Public Function FindGrid(form As Form) As SuperGridControl
         Return DirectCast(form.Controls.Find("SuperGridControl1", True)(0), SuperGridControl)
     End Function
