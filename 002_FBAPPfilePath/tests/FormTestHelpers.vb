@@ -75,6 +75,13 @@ Public Module FormTestHelpers
         Return texts
     End Function
 
+    ''' <summary>
+    ''' The connection that the form holds in its field sqlConnection1.
+    ''' </summary>
+    Public Function ConnectionOf(form As Form) As SQLiteConnection
+        Return form.GetType().GetField("sqlConnection1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form)
+    End Function
+
     Public Function FindGrid(form As Form) As SuperGridControl
         Return DirectCast(form.Controls.Find("SuperGridControl1", True)(0), SuperGridControl)
     End Function

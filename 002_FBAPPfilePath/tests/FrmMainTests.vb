@@ -1,5 +1,3 @@
-Imports System.Data.SQLite
-Imports System.Reflection
 Imports DevComponents.DotNetBar.SuperGrid
 Imports FBAPP_filePath
 Imports Xunit
@@ -104,7 +102,7 @@ Public Class FrmMainTests
     <Fact>
     Public Sub ClosingClosesTheConnection()
         Dim form = StartLoaded()
-        Dim connection = DirectCast(GetType(frm_Main).GetField("sqlConnection1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), SQLiteConnection)
+        Dim connection = ConnectionOf(form)
         form.ButtonX2.PerformClick()
         Assert.True(form.IsDisposed)
         Assert.Equal(ConnectionState.Closed, connection.State)

@@ -1,5 +1,3 @@
-Imports System.Data.SQLite
-Imports System.Reflection
 Imports DevComponents.DotNetBar.Controls
 Imports DevComponents.DotNetBar.SuperGrid
 Imports MultipleTags
@@ -107,7 +105,7 @@ Public Class TaggerTests
     <Fact>
     Public Sub MainClosingClosesTheConnection()
         Dim form = StartMain()
-        Dim connection = DirectCast(GetType(frm_Main).GetField("sqlConnection1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), SQLiteConnection)
+        Dim connection = ConnectionOf(form)
         form.ButtonX2.PerformClick()
         Assert.True(form.IsDisposed)
         Assert.Equal(ConnectionState.Closed, connection.State)
