@@ -23,13 +23,15 @@ Public Module FormTestHelpers
     End Function
 
     ''' <summary>
-    ''' The first column of each row that the query gives, as text.
+    ''' The first column of each row that the query gives, as text; id, when given, is bound to @id.
     ''' </summary>
-    Public Function Query(database As String, sql As String) As List(Of String)
+    Public Function Query(database As String, sql As String, Optional id As String = Nothing) As List(Of String)
         Dim values As New List(Of String)
         Using connection As New SQLiteConnection("Data Source=" & database)
             connection.Open()
-            Using reader = New SQLiteCommand(sql, connection).ExecuteReader()
+            Dim command As New SQLiteCommand(sql, connection)
+            If id IsNot Nothing Then command.Parameters.AddWithValue("@id", id)
+            Using reader = command.ExecuteReader()
                 While reader.Read()
                     values.Add(reader.GetValue(0).ToString())
                 End While

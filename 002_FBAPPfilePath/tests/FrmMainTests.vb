@@ -19,7 +19,7 @@ Public Class FrmMainTests
 
     Private Function PathOf(table As String, key As String, id As String) As String
         Dim column = If(table = "Family", "FamilyPath", "SubFolderPath")
-        Return Query(database, "SELECT " & column & " FROM " & table & " WHERE " & key & " = '" & id & "'").Single()
+        Return Query(database, "SELECT " & column & " FROM " & table & " WHERE " & key & " = @id", id).Single()
     End Function
 
     <Fact>

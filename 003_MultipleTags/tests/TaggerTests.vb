@@ -56,9 +56,9 @@ Public Class TaggerTests
         Dim rows = FindGrid(form).PrimaryGrid.Rows.Cast(Of GridRow)().ToList()
         Assert.Equal({"Door", "Interior", "Review"}, TagsPanel(rows(0)))
         Assert.Equal({"Door", "Review"}, TagsPanel(rows(2)))
-        Assert.Equal({"Door", "Interior", "Review"}, Query(database, "SELECT Tag FROM Tags WHERE FamilyID = '" & DoorID & "' ORDER BY Tag"))
-        Assert.Equal({"Admin|Door", "Admin|Review"}, Query(database, "SELECT UserName || '|' || Tag FROM Tags WHERE FamilyID = '" & OfficeID & "' ORDER BY Tag"))
-        Assert.Equal(2, Query(database, "SELECT DISTINCT TagID FROM Tags WHERE FamilyID = '" & OfficeID & "'").Count)
+        Assert.Equal({"Door", "Interior", "Review"}, Query(database, "SELECT Tag FROM Tags WHERE FamilyID = @id ORDER BY Tag", DoorID))
+        Assert.Equal({"Admin|Door", "Admin|Review"}, Query(database, "SELECT UserName || '|' || Tag FROM Tags WHERE FamilyID = @id ORDER BY Tag", OfficeID))
+        Assert.Equal(2, Query(database, "SELECT DISTINCT TagID FROM Tags WHERE FamilyID = @id", OfficeID).Count)
     End Sub
 
     <Fact>
