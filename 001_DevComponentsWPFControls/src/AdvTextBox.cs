@@ -360,11 +360,11 @@ namespace DevComponents.WPF.Controls
                 return v;
             }
             PreviewTextChangeResponse response = handler.PreviewTextSet((string) v);
-            if (response.Action == PreviewTextChangeAction.Reject)
+            if ((response != null) && (response.Action == PreviewTextChangeAction.Reject))
             {
                 return null;
             }
-            if (response.Action == PreviewTextChangeAction.Accept)
+            if ((response == null) || (response.Action == PreviewTextChangeAction.Accept))
             {
                 return v;
             }
@@ -516,10 +516,10 @@ namespace DevComponents.WPF.Controls
             PasswordBox templateChild = base.GetTemplateChild("PasswordBox") as PasswordBox;
             if (templateChild != null)
             {
-                // The option is captured when the template is applied; a later option change
-                // between password modes does not update this handler.
+                // The option is read when the password changes, so a later change between password
+                // modes is followed.
                 PasswordOption localOption = this.PasswordOption;
-                templateChild.PasswordChanged += (s, e) => this.SetTextFromPassword((PasswordBox) s, localOption);
+                templateChild.PasswordChanged += (s, e) => this.SetTextFromPassword((PasswordBox) s, this.PasswordOption);
                 SecureString str;
                 if ((localOption != PasswordOption.SecurePasswordBindable) || ((str = (SecureString) base.GetValue(SecurePasswordProperty)) == null))
                 {

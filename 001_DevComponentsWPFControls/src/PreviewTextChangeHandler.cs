@@ -53,7 +53,7 @@ namespace DevComponents.WPF.Controls
 
         /// <summary>
         /// Checks text assigned to Text, and the text the box holds when it loads. Null leaves the
-        /// text unchanged at load, but an assignment needs a response.
+        /// text unchanged.
         /// </summary>
         public virtual PreviewTextChangeResponse PreviewTextSet(string text)
         {
