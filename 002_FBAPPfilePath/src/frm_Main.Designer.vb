@@ -367,7 +367,7 @@ Partial Class frm_Main
         '
         'OpenFileDialog1
         '
-        Me.OpenFileDialog1.InitialDirectory = """c:\"""
+        Me.OpenFileDialog1.InitialDirectory = "c:\"
         '
         'frm_Main
         '

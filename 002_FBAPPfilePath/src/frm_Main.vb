@@ -123,10 +123,13 @@ Public Class frm_Main
                     ' table.
                     If Not sqliteDataReader.GetString(1) = "FB_Folder" Then
 
-                        Dim imgByte() As Byte, imgFile As Image, FileInfo As FileInfo
-                        imgByte = sqliteDataReader.Item(3)
-                        imgFile = ByteToImage(imgByte)
-                        imgFile = bitmapScaleByWidth(imgFile, 25)
+                        Dim imgByte() As Byte, imgFile As Image = Nothing, FileInfo As FileInfo
+                        ' A NULL Image leaves the row without a thumbnail.
+                        If Not sqliteDataReader.IsDBNull(3) Then
+                            imgByte = sqliteDataReader.Item(3)
+                            imgFile = ByteToImage(imgByte)
+                            imgFile = bitmapScaleByWidth(imgFile, 25)
+                        End If
                         FileInfo = New IO.FileInfo(sqliteDataReader.GetString(2))
 
                         Dim tempVer As String = Nothing
@@ -166,6 +169,7 @@ Public Class frm_Main
 
                 End While
             End If
+            sqliteDataReader.Close()
 
             '*****************************************************
             '**** Sub Folder 
@@ -189,6 +193,7 @@ Public Class frm_Main
                     row.Tag = sqliteDataReader.GetValue(0)
                 End While
             End If
+            sqliteDataReader.Close()
 
             '*****************************************************
             '**** End Sub Folder 
@@ -213,6 +218,8 @@ Public Class frm_Main
         ' The image is drawn one pixel past the target size so it fills the right and bottom
         ' edges.
         g.DrawImage(bm, 0, 0, resized_Bm.Width + 1, resized_Bm.Height + 1)
+        g.Dispose()
+        bm.Dispose()
 
         Return resized_Bm
     End Function
@@ -222,6 +229,7 @@ Public Class frm_Main
         Dim MS As System.IO.MemoryStream = New System.IO.MemoryStream(imageBytes, 0, imageBytes.Length)
 
         MS.Write(imageBytes, 0, imageBytes.Length)
+        MS.Position = 0
         Dim img As Bitmap = New Bitmap(MS)
         Return img
     End Function
@@ -258,7 +266,7 @@ Public Class frm_Main
                 queryString = "Update SubFolders SET SubFolderPath = @path WHERE SubFolderID = @id"
             Else
 
-                If FilePath.EndsWith(".rvt".ToLower) Then
+                If FilePath.ToLower.EndsWith(".rvt") Then
                     queryString = "Update Family SET FamilyPath = @path WHERE FamilyID = @id"
                 Else
                     queryString = "Update Family SET FamilyPath = @path WHERE FamilyID = @id"
@@ -278,10 +286,10 @@ Public Class frm_Main
             updateQuery1.Parameters.AddWithValue("@id", e.GridCell.GridRow.Tag)
 
             ' Every cell change is written at once, including changes made by find-and-replace.
-            ' Any error is swallowed, so a failed write leaves the grid and the file different.
+            ' A failed write is shown, as the grid keeps the new value.
             updateQuery1.ExecuteNonQuery()
         Catch ex As Exception
-
+            MsgBox(ex.Message.ToString())
         End Try
 
     End Sub
@@ -291,13 +299,14 @@ Public Class frm_Main
     End Sub
 
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        iniTable()
+        ' The grid is filled on the UI thread that owns it.
+        SuperGridControl1.Invoke(New MethodInvoker(AddressOf iniTable))
 
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         SuperGridControl1.Visible = True
-        LabelItem1.Text = "READY"
+        LabelItem1.Text = If(e.Error Is Nothing, "READY", e.Error.GetBaseException().Message)
         ProgressBarItem1.Visible = False
         ProgressBarItem1.Refresh()
 
@@ -309,6 +318,11 @@ Public Class frm_Main
     End Sub
 
     Private Sub BackgroundWorker2_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
+        ' The text boxes and the grid are read and changed on the UI thread that owns them.
+        If SuperGridControl1.InvokeRequired Then
+            SuperGridControl1.Invoke(New System.ComponentModel.DoWorkEventHandler(AddressOf BackgroundWorker2_DoWork), sender, e)
+            Return
+        End If
         Dim grid = SuperGridControl1.PrimaryGrid
         ' With no rows selected, every row is searched; otherwise only the selected rows. Replace
         ' is case-sensitive and changes every match. For example, find "D:\Old" and replace
@@ -319,7 +333,7 @@ Public Class frm_Main
 
             For Each row In grid.Rows
                 ' An empty Find text matches every row, and String.Replace throws on it. The
-                ' worker then stops, and RunWorkerCompleted still shows READY.
+                ' worker then stops, and RunWorkerCompleted shows the error.
                 If row.Cells(2).Value.ToString.Contains(TextBoxX1.Text) Then
                     ' Setting Value raises CellValueChanged, which saves the new path to the
                     ' database.
@@ -337,7 +351,7 @@ Public Class frm_Main
     End Sub
 
     Private Sub BackgroundWorker2_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker2.RunWorkerCompleted
-        LabelItem1.Text = "READY"
+        LabelItem1.Text = If(e.Error Is Nothing, "READY", e.Error.GetBaseException().Message)
         ProgressBarItem1.Visible = False
         ProgressBarItem1.Refresh()
 

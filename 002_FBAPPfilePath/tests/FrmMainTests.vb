@@ -8,6 +8,7 @@ Public Class FrmMainTests
 
     Private Function StartWith(file As String) As frm_Main
         Global.FBAPP_filePath.My.MySettings.Default.prevDBFile = file
+        Control.CheckForIllegalCrossThreadCalls = True
         Return ShowForm(Of frm_Main)()
     End Function
 
@@ -50,6 +51,31 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
+    Public Sub LoadsPastAFamilyWithoutThumbnail()
+        Query(database, "INSERT INTO Family VALUES ('8c2e5a10-0006-4a6b-9d1e-000000000006', 'Lamp01', '/families/Lights/Lamp01.rfa', NULL, NULL, 'Lighting')")
+        Dim form As frm_Main = Nothing
+        Assert.Empty(AnswerMessageBoxes(Sub() form = StartLoaded(), Function() True))
+        Using form
+            Dim grid = FindGrid(form)
+            Assert.Equal({"Door01", "Window01", "Office", "Chair01", "Live Folder", "Lamp01", "Sub Folder", "Sub Folder"}, Column(grid, 1))
+            Assert.Equal("<Nothing>", Column(grid, 0)(5))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LoadErrorsAreShown()
+        IO.File.WriteAllBytes(database, Enumerable.Repeat(CByte(1), 4096).ToArray())
+        Dim texts = AnswerMessageBoxes(Sub() StartLoaded().Dispose(), Function() True)
+        Assert.StartsWith("file is not a database", texts(0))
+        Dim semicolon = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ";.db")
+        IO.File.Copy(NewDatabase(), semicolon)
+        Using form = StartWith(semicolon)
+            PumpUntil(Function() form.LabelItem1.Text <> "FETCHING DATA")
+            Assert.Contains("ConnectionString", form.LabelItem1.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EditedPathIsStoredByTheRowKind()
         Using form = StartLoaded()
             Dim rows = FindGrid(form).PrimaryGrid.Rows.Cast(Of GridRow)().ToList()
@@ -61,6 +87,27 @@ Public Class FrmMainTests
             Assert.Equal("/archive/Office.rvt", PathOf("Family", "FamilyID", "8c2e5a10-0003-4a6b-9d1e-000000000003"))
             Assert.Equal("/library", PathOf("Family", "FamilyID", "8c2e5a10-0005-4a6b-9d1e-000000000005"))
             Assert.Equal("/library/Doors/Interior", PathOf("Subfolders", "SubFolderID", "5b1d0c20-0001-4e2a-8f3b-000000000001"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditedUpperCaseRvtPathIsStoredAsTyped()
+        Query(database, "INSERT INTO Family SELECT '8c2e5a10-0007-4a6b-9d1e-000000000007', 'Tower', '/projects/Tower.RVT', Image, '2020', 'Project' FROM Family WHERE FamilyName = 'Office'")
+        Using form = StartLoaded()
+            Dim tower = FindGrid(form).PrimaryGrid.Rows.Cast(Of GridRow)().Single(Function(r) r.Cells(1).Value = "Tower")
+            tower.Cells(2).Value = "/archive/Tower.RVT"
+            Assert.Equal("/archive/Tower.RVT", PathOf("Family", "FamilyID", "8c2e5a10-0007-4a6b-9d1e-000000000007"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FailedWritesAreShown()
+        Query(database, "CREATE TRIGGER Refuse BEFORE UPDATE ON Family BEGIN SELECT RAISE(ABORT, 'refused'); END")
+        Using form = StartLoaded()
+            Dim rows = FindGrid(form).PrimaryGrid.Rows.Cast(Of GridRow)().ToList()
+            Assert.Contains("refused", Assert.Single(AnswerMessageBoxes(Sub() rows(0).Cells(2).Value = "/library/Doors", Function() True)))
+            rows(1).IsSelected = True
+            Assert.Contains("refused", Assert.Single(AnswerMessageBoxes(Sub() ReplaceWithGo(form), Function() True)))
         End Using
     End Sub
 
