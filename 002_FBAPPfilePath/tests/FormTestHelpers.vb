@@ -42,6 +42,8 @@ Public Module FormTestHelpers
 
     Public Function ShowForm(Of T As {Form, New})() As T
         SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        ' Controls used off their own thread throw, as under a debugger.
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim form As New T
         form.Show()
         Return form

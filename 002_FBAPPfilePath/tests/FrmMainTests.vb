@@ -8,7 +8,6 @@ Public Class FrmMainTests
 
     Private Function StartWith(file As String) As frm_Main
         Global.FBAPP_filePath.My.MySettings.Default.prevDBFile = file
-        Control.CheckForIllegalCrossThreadCalls = True
         Return ShowForm(Of frm_Main)()
     End Function
 

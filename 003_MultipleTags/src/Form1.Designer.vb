@@ -217,7 +217,7 @@ Partial Class Form1
         '
         'OpenFileDialog1
         '
-        Me.OpenFileDialog1.InitialDirectory = """c:\"""
+        Me.OpenFileDialog1.InitialDirectory = "c:\"
         '
         'Form1
         '

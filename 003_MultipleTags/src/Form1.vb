@@ -43,12 +43,15 @@ Public Class Form1
                         ' Rows named FB_Folder are not listed.
                         If reader.GetString(1) = "FB_Folder" Then
                         Else
-                            ' The Image column must hold a blob; any exception in this loop goes
-                            ' to the outer catch, which shows the message and stops loading
-                            ' further rows.
-                            Dim byteImage As Byte() = CType(reader(3), Byte())
-                            Dim newImage As Image = ByteToImage(byteImage)
-                            newImage = bitmapScaleByWidth(newImage, 25)
+                            ' A NULL Image leaves the row without a thumbnail; any exception in
+                            ' this loop goes to the outer catch, which shows the message and stops
+                            ' loading further rows.
+                            Dim newImage As Image = Nothing
+                            If Not reader.IsDBNull(3) Then
+                                Dim byteImage As Byte() = CType(reader(3), Byte())
+                                newImage = ByteToImage(byteImage)
+                                newImage = bitmapScaleByWidth(newImage, 25)
+                            End If
                             Dim d As FileInfo = New FileInfo(reader.GetString(2))
 
                             Dim familyVersion As String = Nothing
@@ -106,14 +109,17 @@ Public Class Form1
                                 gridRowTag.Rows.Add(gridPanel2)
 
                             End If
+                            reader2.Close()
 
                         End If
                     Loop
                 End If
+                reader.Close()
                 .EndUpdate()
             End With
 
         Catch ex As Exception
+            superGridControl1.EndUpdate()
             MsgBox(ex.Message.ToString)
             MsgBox(ex.StackTrace.ToString)
             Exit Sub
@@ -139,6 +145,9 @@ Public Class Form1
     Private Sub iniTokinEditor()
 
 
+        ' Opening another database fills the editor again, so the old tokens and separators go.
+        TokenEditor1.Tokens.Clear()
+        TokenEditor1.Separators.Clear()
         TokenEditor1.BackgroundStyle.Class = "DateTimeInputBackground"
         TokenEditor1.BackgroundStyle.CornerType = eCornerType.Square
 
@@ -276,7 +285,7 @@ Public Class Form1
         Else
             If Not File.Exists("C:\ProgramData\PriraVia\Family Browser R2\dbloc" + revitVer + ".txt") Then
                 Try
-                    If Not Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\PriraVia\Family Browser R2") Then Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\PriraVia\Family Browser R2")
+                    If Not Directory.Exists(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\TORBEFEN R2\" + revitVer) Then Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\TORBEFEN R2\" + revitVer)
 
                     Dim SW As StreamWriter
                     SW = New StreamWriter("C:\ProgramData\PriraVia\Family Browser R2\dbloc" + revitVer + ".txt", False)
@@ -319,6 +328,8 @@ Public Class Form1
         Dim g As Graphics = Graphics.FromImage(b)
         ' Draw the original bitmap scaled
         g.DrawImage(bm, 0, 0, b.Width + 1, b.Height + 1)
+        g.Dispose()
+        bm.Dispose()
         Return b
     End Function
 
@@ -326,6 +337,7 @@ Public Class Form1
 
         Dim mstream As New System.IO.MemoryStream(imageBytes, 0, imageBytes.Length)
         mstream.Write(imageBytes, 0, imageBytes.Length)
+        mstream.Position = 0
         ' GDI+ needs the stream to stay open for the life of the Bitmap, so mstream is not closed
         ' here.
         Dim img As Image = New Bitmap(mstream)
@@ -350,9 +362,10 @@ Public Class Form1
 
         Dim reader As SQLiteDataReader = command.ExecuteReader
         If reader.HasRows = True Then
-
+            reader.Close()
             Return True
         Else
+            reader.Close()
             Return False
         End If
 
@@ -427,6 +440,7 @@ Public Class Form1
                         gRow.Rows.Add(gridPanel2)
 
                     End If
+                    reader.Close()
 
                 Else
                     ' With no tokens selected, the message shows once and no row is processed.

@@ -321,7 +321,7 @@ Partial Class frm_Main
         '
         'OpenFileDialog1
         '
-        Me.OpenFileDialog1.InitialDirectory = """c:\"""
+        Me.OpenFileDialog1.InitialDirectory = "c:\"
         '
         'TokenEditor1
         '

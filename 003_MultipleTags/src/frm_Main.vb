@@ -125,13 +125,16 @@ Public Class frm_Main
                         ' Rows whose FamilyName is FB_Folder are not shown in the grid.
                         If sqlReader.GetString(1) <> "FB_Folder" Then
                             'Load and Re-Size Image
-                            iByte = sqlReader(3)
-                            Dim img As Image
-                            img = ByteToImage(iByte)
-                            ' Thumbnails are 25 pixels wide and keep the aspect ratio. For
-                            ' example, a 200x150 image gives a ratio of 0.125 and a 25x19
-                            ' thumbnail, since 18.75 rounds to 19.
-                            img = bitmapScaleByWidth(img, 25)
+                            ' A NULL Image leaves the row without a thumbnail.
+                            Dim img As Image = Nothing
+                            If Not sqlReader.IsDBNull(3) Then
+                                iByte = sqlReader(3)
+                                img = ByteToImage(iByte)
+                                ' Thumbnails are 25 pixels wide and keep the aspect ratio. For
+                                ' example, a 200x150 image gives a ratio of 0.125 and a 25x19
+                                ' thumbnail, since 18.75 rounds to 19.
+                                img = bitmapScaleByWidth(img, 25)
+                            End If
                             'End Load and Re-Size Image
 
                             sqlTrace = sqlReader.GetString(2)
@@ -196,14 +199,17 @@ Public Class frm_Main
                                 currentRow.Rows.Add(rowTag)
 
                             End If
+                            sqlReader2.Close()
 
                         End If
                     End While
 
                 End If
+                sqlReader.Close()
             End With
             superGridControl1.EndUpdate()
         Catch ex As Exception
+            superGridControl1.EndUpdate()
             MsgBox(ex.Message.ToString & " -> " & sqlTrace)
             MsgBox(ex.StackTrace.ToString)
 
@@ -221,6 +227,8 @@ Public Class frm_Main
         Dim newBM As New Bitmap(CInt(oldBM.Width * resize_ratio), CInt(oldBM.Height * resize_ratio))
         Dim gOBJ As Graphics = Graphics.FromImage(newBM)
         gOBJ.DrawImage(oldBM, 0, 0, newBM.Width + 1, newBM.Height + 1)
+        gOBJ.Dispose()
+        oldBM.Dispose()
         Return newBM
 
     End Function
@@ -231,6 +239,7 @@ Public Class frm_Main
     Function ByteToImage(imageBytes() As Byte) As Image
         Dim ms As New MemoryStream(imageBytes, 0, imageBytes.Length)
         ms.Write(imageBytes, 0, imageBytes.Length)
+        ms.Position = 0
         Dim strem As Bitmap = New Bitmap(ms)
         Return strem
     End Function
@@ -242,8 +251,8 @@ Public Class frm_Main
 
 
     ''' <summary>
-    ''' The tags are written on BackgroundWorker2, and RunWorkerCompleted resets the status bar. A
-    ''' second click before the worker finishes makes RunWorkerAsync throw
+    ''' BackgroundWorker2 has the tags written on the UI thread, and RunWorkerCompleted resets the
+    ''' status bar. A second click before the worker finishes makes RunWorkerAsync throw
     ''' InvalidOperationException.
     ''' </summary>
     Private Sub ButtonX1_Click(sender As Object, e As EventArgs) Handles ButtonX1.Click
@@ -275,7 +284,7 @@ Public Class frm_Main
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message.ToString)
         End Try
     End Sub
 
@@ -283,7 +292,8 @@ Public Class frm_Main
 
     End Sub
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
-        iniTable()
+        ' The grid is filled on the UI thread that owns it.
+        superGridControl1.Invoke(New MethodInvoker(AddressOf iniTable))
     End Sub
     ''' <summary>
     ''' RunWorkerCompleted runs on the UI thread. It shows the grid again after Load or
@@ -291,7 +301,7 @@ Public Class frm_Main
     ''' </summary>
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
         superGridControl1.Visible = True
-        LabelItem1.Text = "READY"
+        LabelItem1.Text = If(e.Error Is Nothing, "READY", e.Error.GetBaseException().Message)
         ProgressBarItem1.Visible = False
         ProgressBarItem1.Refresh()
         LabelItem1.Refresh()
@@ -300,11 +310,12 @@ Public Class frm_Main
     End Sub
 
     Private Sub BackgroundWorker2_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker2.DoWork
-        addTags()
+        ' The selection and the tag box are read, and the grid changed, on the UI thread.
+        superGridControl1.Invoke(New MethodInvoker(AddressOf addTags))
     End Sub
 
     Private Sub BackgroundWorker2_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker2.RunWorkerCompleted
-        LabelItem1.Text = "READY"
+        LabelItem1.Text = If(e.Error Is Nothing, "READY", e.Error.GetBaseException().Message)
         ProgressBarItem1.Visible = False
         ProgressBarItem1.Refresh()
         LabelItem1.Refresh()
@@ -360,8 +371,10 @@ Public Class frm_Main
         Dim sqlReader As SQLiteDataReader
         sqlReader = cmd.ExecuteReader()
         If sqlReader.HasRows Then
+            sqlReader.Close()
             Return True
         Else
+            sqlReader.Close()
             Return False
         End If
 
@@ -438,6 +451,7 @@ Public Class frm_Main
                         row.Rows.Add(rowTag)
 
                     End If
+                    sqlReader2.Close()
 
 
                 Else

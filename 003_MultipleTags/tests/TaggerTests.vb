@@ -77,6 +77,35 @@ Public Class TaggerTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Whether the grid draws its rows: its caption bar is painted at the top.
+    ''' </summary>
+    Private Shared Function Drawn(form As Form) As Boolean
+        Dim grid = FindGrid(form)
+        Using picture As New Bitmap(grid.Width, grid.Height)
+            grid.DrawToBitmap(picture, New Rectangle(Point.Empty, grid.Size))
+            Return picture.GetPixel(5, 5).ToArgb() = SystemColors.ControlDark.ToArgb()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub BothWindowsLoadPastAMissingThumbnailAndShowALoadError()
+        Query(database, "INSERT INTO Family VALUES ('8c2e5a10-0006-4a6b-9d1e-000000000006', 'Lamp01', '/families/Lights/Lamp01.rfa', NULL, NULL, 'Lighting')")
+        Query(database, "INSERT INTO Family VALUES ('8c2e5a10-0007-4a6b-9d1e-000000000007', 'Sketch', NULL, NULL, NULL, 'Generic')")
+        Dim main As frm_Main = Nothing, tags As Form1 = Nothing
+        Dim texts = AnswerMessageBoxes(Sub() main = StartMain(), Function() True)
+        texts.AddRange(AnswerMessageBoxes(Sub() tags = Start(Of Form1)(database), Function() True))
+        Assert.Equal(4, texts.Count)
+        Assert.StartsWith("Specified cast is not valid.", texts(0))
+        Assert.StartsWith("Specified cast is not valid.", texts(2))
+        For Each form As Form In {main, tags}
+            Using form
+                Assert.Equal({"Door01", "Window01", "Office", "Chair01", "Lamp01"}, Column(FindGrid(form), 1))
+                Assert.True(Drawn(form))
+            End Using
+        Next
+    End Sub
+
     <Fact>
     Public Sub MainAddsEachNewTagToSelectedRowsOnce()
         Using form = StartMain()
@@ -119,6 +148,21 @@ Public Class TaggerTests
             EnterTags(form, form.TokenEditor1)
             form.Button1.PerformClick()
             AssertTagsAdded(form)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TagsEditorOpensAnotherDatabase()
+        Dim second = NewDatabase()
+        Query(second, "INSERT INTO Tags VALUES ('8c2e5a10-0004-4a6b-9d1e-000000000004', 'Seating', '7a3f9e30-0005-4c5d-a6e7-000000000005', 'Admin')")
+        Using form = Start(Of Form1)(database), timer As New System.Windows.Forms.Timer With {.Interval = 100}
+            ' The file dialog is closed as it opens, and keeps the file name given to it.
+            form.OpenFileDialog1.FileName = second
+            AddHandler timer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot form).ToList().ForEach(Sub(f) f.Close())
+            timer.Start()
+            form.OpenDatabaseToolStripMenuItem.PerformClick()
+            Assert.Equal("Tags Editor : " & second, form.Text)
+            Assert.Equal({"Door", "Interior", "Seating", "Window"}, form.TokenEditor1.Tokens.Select(Function(t) t.Value))
         End Using
     End Sub
 
