@@ -145,8 +145,8 @@ namespace DevComponents.WPF.Controls
 
                     case PasswordOption.SecurePassword:
                     {
-                        PasswordBox templateChild = base.GetTemplateChild("PasswordBox") as PasswordBox;
-                        return templateChild?.SecurePassword;
+                        PasswordBox passwordBox = base.GetTemplateChild("PasswordBox") as PasswordBox;
+                        return passwordBox?.SecurePassword;
                     }
                     default:
                         return null;
@@ -256,7 +256,6 @@ namespace DevComponents.WPF.Controls
 
         protected override void OnPreviewTextInput(TextCompositionEventArgs e)
         {
-            PreviewTextChangeResponse response;
             base.OnPreviewTextInput(e);
             if (e.Handled)
             {
@@ -271,14 +270,13 @@ namespace DevComponents.WPF.Controls
             PreviewTextChangeHandler previewTextChangeHandler = this.PreviewTextChangeHandler;
             if (previewTextChangeHandler != null)
             {
-                response = previewTextChangeHandler.PreviewTextInput(e.Text, this.Text, this.CaretIndex, this.SelectionLength);
+                PreviewTextChangeResponse response = previewTextChangeHandler.PreviewTextInput(e.Text, this.Text, this.CaretIndex, this.SelectionLength);
                 e.Handled = this.ProcessPreviewTextChangeResponse(response, previewTextChangeHandler);
             }
         }
 
         protected override void OnPreviewKeyDown(KeyEventArgs e)
         {
-            PreviewTextChangeResponse response;
             base.OnPreviewKeyDown(e);
             // With UpdateOnEnter on, Enter pushes the text to the source only for TwoWay or
             // OneWayToSource bindings; the key is marked handled only when that push happens.
@@ -293,7 +291,7 @@ namespace DevComponents.WPF.Controls
             PreviewTextChangeHandler previewTextChangeHandler = this.PreviewTextChangeHandler;
             if (previewTextChangeHandler != null)
             {
-                response = previewTextChangeHandler.PreviewKeyPress(e.Key, this.Text, this.CaretIndex, this.SelectionLength);
+                PreviewTextChangeResponse response = previewTextChangeHandler.PreviewKeyPress(e.Key, this.Text, this.CaretIndex, this.SelectionLength);
                 e.Handled = this.ProcessPreviewTextChangeResponse(response, previewTextChangeHandler);
             }
         }
@@ -376,13 +374,11 @@ namespace DevComponents.WPF.Controls
 
         private static void EnsureCoercedProperties(AdvTextBox textBox, CoerceTextInfo info)
         {
-            int? caretIndex = info.CaretIndex;
-            if (caretIndex != null)
+            if (info.CaretIndex != null)
             {
                 textBox.CaretIndex = textBox.SelectionStart = info.CaretIndex.Value;
             }
-            int? selectionLength = info.SelectionLength;
-            if (selectionLength != null)
+            if (info.SelectionLength != null)
             {
                 textBox.SelectionLength = info.SelectionLength.Value;
             }
@@ -390,7 +386,6 @@ namespace DevComponents.WPF.Controls
 
         private void DataObject_Pasting(object sender, DataObjectPastingEventArgs e)
         {
-            PreviewTextChangeResponse response;
             PreviewTextChangeHandler previewTextChangeHandler = this.PreviewTextChangeHandler;
             // Only string data is checked; other formats paste as usual. Handled pastes are
             // canceled so the validator's result stands.
@@ -401,7 +396,7 @@ namespace DevComponents.WPF.Controls
             string data = (string) e.SourceDataObject.GetData(System.Windows.DataFormats.StringFormat, true);
             if (!string.IsNullOrEmpty(data))
             {
-                response = previewTextChangeHandler.PreviewTextInput(data, this.Text, this.CaretIndex, this.SelectionLength);
+                PreviewTextChangeResponse response = previewTextChangeHandler.PreviewTextInput(data, this.Text, this.CaretIndex, this.SelectionLength);
                 e.Handled = this.ProcessPreviewTextChangeResponse(response, previewTextChangeHandler);
                 if (e.Handled)
                 {
@@ -423,35 +418,33 @@ namespace DevComponents.WPF.Controls
             this.Dispatcher.BeginInvoke(new Action(() => this.PreviewTextChangeHandler.ActiveResponse = null), DispatcherPriority.Normal, new object[0]);
             // True means the input was rejected or replaced, and callers then mark the event
             // handled so the original input is not applied.
-            bool flag = false;
-            object obj2 = response.Message;
+            bool handled = false;
+            object message = response.Message;
             switch (response.Action)
             {
                 case PreviewTextChangeAction.Accept:
                     break;
 
                 case PreviewTextChangeAction.Reject:
-                    if (obj2 == null)
+                    if (message == null)
                     {
-                        obj2 = handler.RejectionMessage;
+                        message = handler.RejectionMessage;
                     }
-                    flag = true;
+                    handled = true;
                     break;
 
                 case PreviewTextChangeAction.Coerce:
-                    flag = true;
+                    handled = true;
                     // This assignment reenters Text_CoerceValueCallback, which returns the value
                     // unchanged because ActiveResponse is already set.
                     this.Text = response.CoerceTextInfo.Text;
-                    int? caretIndex = response.CoerceTextInfo.CaretIndex;
-                    if (caretIndex != null)
+                    if (response.CoerceTextInfo.CaretIndex != null)
                     {
                         // The caret index is applied after Text, because setting Text moves the
                         // caret.
                         this.SelectionStart = this.CaretIndex = response.CoerceTextInfo.CaretIndex.Value;
                     }
-                    int? selectionLength = response.CoerceTextInfo.SelectionLength;
-                    if (selectionLength != null)
+                    if (response.CoerceTextInfo.SelectionLength != null)
                     {
                         this.SelectionLength = response.CoerceTextInfo.SelectionLength.Value;
                     }
@@ -462,11 +455,11 @@ namespace DevComponents.WPF.Controls
             }
             // A message shows only when there is one and the response asks for it; a Reject with
             // no message of its own falls back to the handler's RejectionMessage.
-            if ((obj2 != null) && response.ShowMessage)
+            if ((message != null) && response.ShowMessage)
             {
-                this.ShowMessage(obj2, 0.0);
+                this.ShowMessage(message, 0.0);
             }
-            return flag;
+            return handled;
         }
 
         /// <summary>
@@ -476,33 +469,33 @@ namespace DevComponents.WPF.Controls
         /// </summary>
         private void EnsureEmptyValueDisplayText()
         {
-            System.Windows.Controls.TextBlock descendent;
+            System.Windows.Controls.TextBlock placeholder;
             // Nothing is done unless EmptyValueDisplayText has been given a value.
             if (!DependencyExtensions.IsUnsetValue(EmptyValueDisplayTextProperty, this, true))
             {
-                bool flag = string.IsNullOrEmpty(this.Text) && !this.IsKeyboardFocusWithin;
-                descendent = this.GetFirstDescendent<System.Windows.Controls.TextBlock>(t => t.Name == "EmptyValueDisplayTextBlock");
-                if (descendent != null)
+                bool showPlaceholder = string.IsNullOrEmpty(this.Text) && !this.IsKeyboardFocusWithin;
+                placeholder = this.GetFirstDescendent<System.Windows.Controls.TextBlock>(t => t.Name == "EmptyValueDisplayTextBlock");
+                if (placeholder != null)
                 {
-                    descendent.Visibility = flag ? Visibility.Visible : Visibility.Collapsed;
+                    placeholder.Visibility = showPlaceholder ? Visibility.Visible : Visibility.Collapsed;
                 }
-                else if (flag)
+                else if (showPlaceholder)
                 {
-                    System.Windows.Controls.Grid firstDescendent = this.GetFirstDescendent<System.Windows.Controls.Grid>(null);
-                    if (firstDescendent == null)
+                    System.Windows.Controls.Grid grid = this.GetFirstDescendent<System.Windows.Controls.Grid>(null);
+                    if (grid == null)
                     {
                         return;
                     }
-                    descendent = new System.Windows.Controls.TextBlock
+                    placeholder = new System.Windows.Controls.TextBlock
                     {
                         Name = "EmptyValueDisplayTextBlock",
                         VerticalAlignment = VerticalAlignment.Center,
                         Opacity = 0.5,
                         IsHitTestVisible = false
                     };
-                    (descendent).Bind(FrameworkElement.MarginProperty, this, PaddingProperty, BindingMode.OneWay, PaddingToEmptyValueTextBlockMarginConverter.Default, null, UpdateSourceTrigger.Default, false, false, false, null);
-                    (descendent).Bind(System.Windows.Controls.TextBlock.TextProperty, this, EmptyValueDisplayTextProperty, BindingMode.OneWay, null, null, UpdateSourceTrigger.Default, false, false, false, null);
-                    firstDescendent.Children.Add(descendent);
+                    placeholder.Bind(FrameworkElement.MarginProperty, this, PaddingProperty, BindingMode.OneWay, PaddingToEmptyValueTextBlockMarginConverter.Default, null, UpdateSourceTrigger.Default, false, false, false, null);
+                    placeholder.Bind(System.Windows.Controls.TextBlock.TextProperty, this, EmptyValueDisplayTextProperty, BindingMode.OneWay, null, null, UpdateSourceTrigger.Default, false, false, false, null);
+                    grid.Children.Add(placeholder);
                 }
             }
         }
@@ -513,21 +506,20 @@ namespace DevComponents.WPF.Controls
         /// </summary>
         private void ApplyTemplateForPassword()
         {
-            PasswordBox templateChild = base.GetTemplateChild("PasswordBox") as PasswordBox;
-            if (templateChild != null)
+            PasswordBox passwordBox = base.GetTemplateChild("PasswordBox") as PasswordBox;
+            if (passwordBox != null)
             {
                 // The option is read when the password changes, so a later change between password
                 // modes is followed.
-                PasswordOption localOption = this.PasswordOption;
-                templateChild.PasswordChanged += (s, e) => this.SetTextFromPassword((PasswordBox) s, this.PasswordOption);
-                SecureString str;
-                if ((localOption != PasswordOption.SecurePasswordBindable) || ((str = (SecureString) base.GetValue(SecurePasswordProperty)) == null))
+                passwordBox.PasswordChanged += (s, e) => this.SetTextFromPassword((PasswordBox) s, this.PasswordOption);
+                SecureString securePassword;
+                if ((this.PasswordOption != PasswordOption.SecurePasswordBindable) || ((securePassword = (SecureString) base.GetValue(SecurePasswordProperty)) == null))
                 {
-                    templateChild.Password = this.Text;
+                    passwordBox.Password = this.Text;
                 }
                 else
                 {
-                    templateChild.Password = SecureStringToManagedString(str);
+                    passwordBox.Password = SecureStringToManagedString(securePassword);
                 }
                 Button button = base.GetTemplateChild("PasswordPeekButton") as Button;
                 if (button != null)
@@ -634,8 +626,8 @@ namespace DevComponents.WPF.Controls
             {
                 PreviewTextChangeHandler handler = (PreviewTextChangeHandler) sender;
                 PreviewTextChangeResponse response = handler.Refresh(this.Text, this.CaretIndex, this.SelectionLength);
-                bool flag = this.ProcessPreviewTextChangeResponse(response, handler);
-                if (flag && (response.Action == PreviewTextChangeAction.Reject))
+                bool handled = this.ProcessPreviewTextChangeResponse(response, handler);
+                if (handled && (response.Action == PreviewTextChangeAction.Reject))
                 {
                     this.Text = string.Empty;
                 }
@@ -644,8 +636,8 @@ namespace DevComponents.WPF.Controls
 
         private void HandleShowPasswordChanged(bool showPassword)
         {
-            TextBox templateChild = base.GetTemplateChild("ShowPasswordTextBox") as TextBox;
-            if (templateChild != null)
+            TextBox showPasswordTextBox = base.GetTemplateChild("ShowPasswordTextBox") as TextBox;
+            if (showPasswordTextBox != null)
             {
                 PasswordBox passwordBox = base.GetTemplateChild("PasswordBox") as PasswordBox;
                 if (passwordBox != null)
@@ -653,25 +645,25 @@ namespace DevComponents.WPF.Controls
                     if (showPassword)
                     {
                         string password = passwordBox.Password;
-                        templateChild.Text = password;
+                        showPasswordTextBox.Text = password;
                         if (!string.IsNullOrEmpty(password))
                         {
-                            templateChild.CaretIndex = password.Length;
+                            showPasswordTextBox.CaretIndex = password.Length;
                         }
                         // While revealed, edits in the plain box are copied back to the
                         // PasswordBox, and from there into Text.
-                        templateChild.TextChanged += new TextChangedEventHandler(this.ShowPasswordTextBox_TextChanged);
-                        if (templateChild.Focusable)
+                        showPasswordTextBox.TextChanged += new TextChangedEventHandler(this.ShowPasswordTextBox_TextChanged);
+                        if (showPasswordTextBox.Focusable)
                         {
                             // Focus is moved later through the dispatcher so the revealed box can
                             // take it after the template state is updated.
-                            this.Dispatcher.BeginInvoke(new Func<bool>(templateChild.Focus), new object[0]);
+                            this.Dispatcher.BeginInvoke(new Func<bool>(showPasswordTextBox.Focus), new object[0]);
                         }
                     }
                     else
                     {
-                        templateChild.TextChanged -= new TextChangedEventHandler(this.ShowPasswordTextBox_TextChanged);
-                        templateChild.Text = null;
+                        showPasswordTextBox.TextChanged -= new TextChangedEventHandler(this.ShowPasswordTextBox_TextChanged);
+                        showPasswordTextBox.Text = null;
                         if (this.IsKeyboardFocusWithin)
                         {
                             this.Dispatcher.BeginInvoke(new Func<bool>(passwordBox.Focus), new object[0]);
@@ -684,20 +676,19 @@ namespace DevComponents.WPF.Controls
         [SecuritySafeCritical]
         private static string SecureStringToManagedString(SecureString secure)
         {
-            string str;
-            IntPtr num = Marshal.SecureStringToBSTR(secure);
-            str = Marshal.PtrToStringBSTR(num);
+            IntPtr bstr = Marshal.SecureStringToBSTR(secure);
+            string str = Marshal.PtrToStringBSTR(bstr);
             // The unmanaged BSTR copy is zeroed before it is freed; the returned managed string
             // still holds the password.
-            Marshal.ZeroFreeBSTR(num);
+            Marshal.ZeroFreeBSTR(bstr);
             return str;
         }
 
         private void ShowPasswordTextBox_TextChanged(object sender, TextChangedEventArgs e)
         {
-            TextBox box = (TextBox) sender;
-            PasswordBox box2 = base.GetTemplateChild("PasswordBox") as PasswordBox;
-            box2.Password = box.Text;
+            TextBox showPasswordTextBox = (TextBox) sender;
+            PasswordBox passwordBox = base.GetTemplateChild("PasswordBox") as PasswordBox;
+            passwordBox.Password = showPasswordTextBox.Text;
         }
 
         private class PaddingToEmptyValueTextBlockMarginConverter : ValueConverterBase<PaddingToEmptyValueTextBlockMarginConverter>
