@@ -92,7 +92,7 @@ Public Class frm_Main
                 .ShowTreeLines = False
                 .ShowRowGridIndex = True
 
-                CType(.Caption, GridTextRow).Text = "Families"
+                .Caption.Text = "Families"
 
             End With
 
@@ -230,8 +230,7 @@ Public Class frm_Main
 
         MS.Write(imageBytes, 0, imageBytes.Length)
         MS.Position = 0
-        Dim img As Bitmap = New Bitmap(MS)
-        Return img
+        Return New Bitmap(MS)
     End Function
 
     Private Sub ButtonX2_Click(sender As Object, e As EventArgs) Handles ButtonX2.Click
