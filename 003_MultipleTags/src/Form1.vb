@@ -18,7 +18,7 @@ Public Class Form1
 
         ' The token editor runs queries, so it has to be filled after openDBConnection has opened
         ' the connection.
-        iniTokinEditor()
+        iniTokenEditor()
 
         Try
             With superGridControl1
@@ -29,7 +29,7 @@ Public Class Form1
                 gridPanel1.ShowTreeButtons = True
                 gridPanel1.ShowTreeLines = False
                 gridPanel1.ShowRowGridIndex = True
-                DirectCast(gridPanel1.Caption, GridTextRow).Text = "Families"
+                gridPanel1.Caption.Text = "Families"
                 Dim sqlQuery As String = "SELECT FamilyID, FamilyName, FamilyPath, Image, Version, FamilyCat FROM Family"
 
                 Dim command As SQLiteCommand = New SQLiteCommand
@@ -41,8 +41,7 @@ Public Class Form1
                 If reader.HasRows = True Then
                     Do While reader.Read()
                         ' Rows named FB_Folder are not listed.
-                        If reader.GetString(1) = "FB_Folder" Then
-                        Else
+                        If reader.GetString(1) <> "FB_Folder" Then
                             ' A NULL Image leaves the row without a thumbnail; any exception in
                             ' this loop goes to the outer catch, which shows the message and stops
                             ' loading further rows.
@@ -52,7 +51,7 @@ Public Class Form1
                                 newImage = ByteToImage(byteImage)
                                 newImage = bitmapScaleByWidth(newImage, 25)
                             End If
-                            Dim d As FileInfo = New FileInfo(reader.GetString(2))
+                            Dim fi As FileInfo = New FileInfo(reader.GetString(2))
 
                             Dim familyVersion As String = Nothing
                             ' GetString throws on a NULL Version, so the catch leaves
@@ -67,7 +66,7 @@ Public Class Form1
                             End Try
                             ' The value order must match the designer columns: Image, Family Name,
                             ' Family Path, Family Category, Version.
-                            Dim row As Object() = {newImage, reader.GetString(1), d.DirectoryName, reader.GetValue(5), familyVersion}
+                            Dim row As Object() = {newImage, reader.GetString(1), fi.DirectoryName, reader.GetValue(5), familyVersion}
                             gridPanel1.Rows.Add(New GridRow(row))
                             Dim gridRow1 As GridRow = gridPanel1.Rows.Last()
                             ' The row's Tag holds the FamilyID, which Button1_Click reads back to
@@ -87,26 +86,25 @@ Public Class Form1
                             ' A child Tags panel is attached only when the family has at least one
                             ' tag.
                             If reader2.HasRows = True Then
-                                Dim gridRowTag As GridRow = gridPanel1.Rows.Last()
-                                Dim gridPanel2 As GridPanel = New GridPanel
-                                gridPanel2.ShowTreeButtons = False
-                                gridPanel2.ShowTreeLines = False
-                                gridPanel2.ShowRowGridIndex = False
-                                gridPanel2.Caption = New GridCaption()
-                                DirectCast(gridPanel2.Caption, GridTextRow).Text = "Tags"
-                                gridPanel2.DefaultVisualStyles.CaptionStyles.Default.Alignment = DevComponents.DotNetBar.SuperGrid.Style.Alignment.MiddleLeft
-                                Dim gridColumn As GridColumn = New GridColumn("Tag")
-                                gridColumn.AutoSizeMode = ColumnAutoSizeMode.Fill
-                                gridColumn.ResizeMode = ColumnResizeMode.Proportional
-                                gridColumn.AllowEdit = False
-                                gridPanel2.Columns.Add(gridColumn)
+                                Dim tagPanel As GridPanel = New GridPanel
+                                tagPanel.ShowTreeButtons = False
+                                tagPanel.ShowTreeLines = False
+                                tagPanel.ShowRowGridIndex = False
+                                tagPanel.Caption = New GridCaption()
+                                tagPanel.Caption.Text = "Tags"
+                                tagPanel.DefaultVisualStyles.CaptionStyles.Default.Alignment = DevComponents.DotNetBar.SuperGrid.Style.Alignment.MiddleLeft
+                                Dim tagColumn As GridColumn = New GridColumn("Tag")
+                                tagColumn.AutoSizeMode = ColumnAutoSizeMode.Fill
+                                tagColumn.ResizeMode = ColumnResizeMode.Proportional
+                                tagColumn.AllowEdit = False
+                                tagPanel.Columns.Add(tagColumn)
                                 Do While reader2.Read
 
                                     Dim row2 As Object() = {reader2.GetString(0)}
-                                    gridPanel2.Rows.Add(New GridRow(row2))
+                                    tagPanel.Rows.Add(New GridRow(row2))
 
                                 Loop
-                                gridRowTag.Rows.Add(gridPanel2)
+                                gridRow1.Rows.Add(tagPanel)
 
                             End If
                             reader2.Close()
@@ -142,7 +140,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub iniTokinEditor()
+    Private Sub iniTokenEditor()
 
 
         ' Opening another database fills the editor again, so the old tokens and separators go.
@@ -228,13 +226,13 @@ Public Class Form1
 
         ' The connection string is built from My.Settings.prevDBFile, not from the path argument,
         ' so callers must save the chosen file to that setting before calling.
-        Dim path2 As String = "Data Source=" + My.Settings.prevDBFile
+        Dim conString As String = "Data Source=" + My.Settings.prevDBFile
 
         ' In VB "\\" is two literal backslashes, so each pair is doubled; for example a share
         ' prefix \\srv becomes \\\\srv, while single backslashes stay as they are.
-        path2 = path2.Replace("\\", "\\\\")
+        conString = conString.Replace("\\", "\\\\")
 
-        sqlConnection1 = New SQLiteConnection(path2)
+        sqlConnection1 = New SQLiteConnection(conString)
         sqlConnection1.Open()
 
 
@@ -340,8 +338,7 @@ Public Class Form1
         mstream.Position = 0
         ' GDI+ needs the stream to stay open for the life of the Bitmap, so mstream is not closed
         ' here.
-        Dim img As Image = New Bitmap(mstream)
-        Return img
+        Return New Bitmap(mstream)
 
     End Function
 
@@ -381,11 +378,11 @@ Public Class Form1
 
             For Each gRow As GridRow In superGridControl1.GetSelectedRows()
                 If TokenEditor1.SelectedTokens.Count > 0 Then
-                    For Each t As EditToken In TokenEditor1.SelectedTokens
+                    For Each token As EditToken In TokenEditor1.SelectedTokens
                         Dim rowTag As String = gRow.Tag
                         ' Skipping existing pairs keeps repeated clicks from storing the same tag
                         ' twice on one family.
-                        If Not checkTagAlreadyAssigned(rowTag, t.Value) Then
+                        If Not checkTagAlreadyAssigned(rowTag, token.Value) Then
 
                             ' Each inserted tag row gets its own new GUID as TagID.
                             Dim newTagID As String = Guid.NewGuid.ToString
@@ -396,7 +393,7 @@ Public Class Form1
                             command2.CommandType = CommandType.Text
                             command2.Connection = sqlConnection1
                             command2.Parameters.AddWithValue("@FamilyID", rowTag)
-                            command2.Parameters.AddWithValue("@Tag", t.Value)
+                            command2.Parameters.AddWithValue("@Tag", token.Value)
                             command2.Parameters.AddWithValue("@TagID", newTagID)
 
                             command2.ExecuteNonQuery()
@@ -419,25 +416,25 @@ Public Class Form1
 
                     Dim reader As SQLiteDataReader = command.ExecuteReader
                     If reader.HasRows = True Then
-                        Dim gridPanel2 As GridPanel = New GridPanel
-                        gridPanel2.ShowTreeButtons = False
-                        gridPanel2.ShowTreeLines = False
-                        gridPanel2.ShowRowGridIndex = False
-                        gridPanel2.Caption = New GridCaption()
-                        DirectCast(gridPanel2.Caption, GridTextRow).Text = "Tags"
-                        gridPanel2.DefaultVisualStyles.CaptionStyles.Default.Alignment = DevComponents.DotNetBar.SuperGrid.Style.Alignment.MiddleLeft
-                        Dim gridColumn As GridColumn = New GridColumn("Tag")
-                        gridColumn.AutoSizeMode = ColumnAutoSizeMode.Fill
-                        gridColumn.ResizeMode = ColumnResizeMode.Proportional
-                        gridColumn.AllowEdit = False
-                        gridPanel2.Columns.Add(gridColumn)
+                        Dim tagPanel As GridPanel = New GridPanel
+                        tagPanel.ShowTreeButtons = False
+                        tagPanel.ShowTreeLines = False
+                        tagPanel.ShowRowGridIndex = False
+                        tagPanel.Caption = New GridCaption()
+                        tagPanel.Caption.Text = "Tags"
+                        tagPanel.DefaultVisualStyles.CaptionStyles.Default.Alignment = DevComponents.DotNetBar.SuperGrid.Style.Alignment.MiddleLeft
+                        Dim tagColumn As GridColumn = New GridColumn("Tag")
+                        tagColumn.AutoSizeMode = ColumnAutoSizeMode.Fill
+                        tagColumn.ResizeMode = ColumnResizeMode.Proportional
+                        tagColumn.AllowEdit = False
+                        tagPanel.Columns.Add(tagColumn)
                         Do While reader.Read
 
                             Dim row2 As Object() = {reader.GetString(0)}
-                            gridPanel2.Rows.Add(New GridRow(row2))
+                            tagPanel.Rows.Add(New GridRow(row2))
 
                         Loop
-                        gRow.Rows.Add(gridPanel2)
+                        gRow.Rows.Add(tagPanel)
 
                     End If
                     reader.Close()

@@ -56,11 +56,11 @@ Public Class frm_Main
         ProgressBarItem1.Visible = True
         Me.Refresh()
 
-        ' The connection must be open before iniTokinEditor runs, because it queries the Tags
+        ' The connection must be open before iniTokenEditor runs, because it queries the Tags
         ' table to fill the token drop-down.
         openDBConnection(DBLoc)
 
-        iniTokinEditor()
+        iniTokenEditor()
 
         ' The grid stays hidden until BackgroundWorker1_RunWorkerCompleted shows it again.
         BackgroundWorker1.RunWorkerAsync()
@@ -76,10 +76,10 @@ Public Class frm_Main
             sqlConnection1.Close()
         End If
 
-        Dim DBPath As String = "Data Source=" & My.Settings.prevDBFile
-        DBPath = DBPath.Replace("\\", "\\\\")
+        Dim conString As String = "Data Source=" & My.Settings.prevDBFile
+        conString = conString.Replace("\\", "\\\\")
 
-        sqlConnection1 = New SQLiteConnection(DBPath)
+        sqlConnection1 = New SQLiteConnection(conString)
 
         sqlConnection1.Open()
 
@@ -103,7 +103,7 @@ Public Class frm_Main
                 .ShowTreeButtons = True
                 .ShowTreeLines = False
                 .ShowRowGridIndex = True
-                CType(.Caption, GridTextRow).Text = "Families"
+                .Caption.Text = "Families"
                 'This code populates the SuperGrid control
                 queryString = "SELECT FamilyID, FamilyName, FamilyPath, Image, Version, FamilyCat FROM Family"
                 ' The reader ordinals below follow this SELECT list: 0 FamilyID, 1 FamilyName, 2
@@ -177,26 +177,26 @@ Public Class frm_Main
                             If sqlReader2.HasRows Then
 
                                 Dim currentRow As GridRow = DirectCast(.Rows.Last(), GridRow)
-                                Dim rowTag As New GridPanel()
-                                rowTag.ShowTreeButtons = False
-                                rowTag.ShowTreeLines = False
-                                rowTag.ShowRowGridIndex = False
-                                rowTag.Caption = New GridCaption()
-                                CType(rowTag.Caption, GridTextRow).Text = "Tags"
-                                CType(rowTag.DefaultVisualStyles.CaptionStyles.Default, DevComponents.DotNetBar.SuperGrid.Style.CellVisualStyle).Alignment = DevComponents.DotNetBar.SuperGrid.Style.Alignment.MiddleLeft
+                                Dim tagPanel As New GridPanel()
+                                tagPanel.ShowTreeButtons = False
+                                tagPanel.ShowTreeLines = False
+                                tagPanel.ShowRowGridIndex = False
+                                tagPanel.Caption = New GridCaption()
+                                tagPanel.Caption.Text = "Tags"
+                                tagPanel.DefaultVisualStyles.CaptionStyles.Default.Alignment = DevComponents.DotNetBar.SuperGrid.Style.Alignment.MiddleLeft
 
                                 'Create Columns for Tags
                                 Dim tagColumn As New GridColumn("Tag")
                                 tagColumn.AutoSizeMode = ColumnAutoSizeMode.Fill
                                 tagColumn.ResizeMode = ColumnResizeMode.NonPercentageFill
                                 tagColumn.AllowEdit = False
-                                rowTag.Columns.Add(tagColumn)
+                                tagPanel.Columns.Add(tagColumn)
 
                                 While sqlReader2.Read()
                                     Dim pitem As Object() = New Object() {sqlReader2.GetString(0)}
-                                    rowTag.Rows.Add(New GridRow(pitem))
+                                    tagPanel.Rows.Add(New GridRow(pitem))
                                 End While
-                                currentRow.Rows.Add(rowTag)
+                                currentRow.Rows.Add(tagPanel)
 
                             End If
                             sqlReader2.Close()
@@ -240,8 +240,7 @@ Public Class frm_Main
         Dim ms As New MemoryStream(imageBytes, 0, imageBytes.Length)
         ms.Write(imageBytes, 0, imageBytes.Length)
         ms.Position = 0
-        Dim strem As Bitmap = New Bitmap(ms)
-        Return strem
+        Return New Bitmap(ms)
     End Function
     Private Sub ButtonX2_Click(sender As Object, e As EventArgs) Handles ButtonX2.Click
 
@@ -398,9 +397,7 @@ Public Class frm_Main
 
 
                         If checkTagAlreadyAssigned(rowGUID, token.Value) = False Then
-                            Dim guid As Guid
-                            guid = Guid.NewGuid()
-                            Dim guidStr As String = guid.ToString
+                            Dim guidStr As String = Guid.NewGuid().ToString
                             Dim insertQuery As String = "INSERT INTO [Tags] ([FamilyID],[Tag],[TagID],[UserName]) VALUES(@FamilyID, @Tag, @TagID, 'Admin')"
                             Dim insertCmd As New SQLiteCommand
                             insertCmd.CommandText = insertQuery
@@ -429,26 +426,26 @@ Public Class frm_Main
 
                     If sqlReader2.HasRows Then
 
-                        Dim rowTag As New GridPanel()
-                        rowTag.ShowTreeButtons = False
-                        rowTag.ShowTreeLines = False
-                        rowTag.ShowRowGridIndex = False
-                        rowTag.Caption = New GridCaption()
-                        CType(rowTag.Caption, GridTextRow).Text = "Tags"
-                        CType(rowTag.DefaultVisualStyles.CaptionStyles.Default, DevComponents.DotNetBar.SuperGrid.Style.CellVisualStyle).Alignment = DevComponents.DotNetBar.SuperGrid.Style.Alignment.MiddleLeft
+                        Dim tagPanel As New GridPanel()
+                        tagPanel.ShowTreeButtons = False
+                        tagPanel.ShowTreeLines = False
+                        tagPanel.ShowRowGridIndex = False
+                        tagPanel.Caption = New GridCaption()
+                        tagPanel.Caption.Text = "Tags"
+                        tagPanel.DefaultVisualStyles.CaptionStyles.Default.Alignment = DevComponents.DotNetBar.SuperGrid.Style.Alignment.MiddleLeft
 
                         'Create Columns for Tags
                         Dim tagColumn As New GridColumn("Tag")
                         tagColumn.AutoSizeMode = ColumnAutoSizeMode.Fill
                         tagColumn.ResizeMode = ColumnResizeMode.NonPercentageFill
                         tagColumn.AllowEdit = False
-                        rowTag.Columns.Add(tagColumn)
+                        tagPanel.Columns.Add(tagColumn)
 
                         While sqlReader2.Read()
                             Dim pitem As Object() = New Object() {sqlReader2.GetString(0)}
-                            rowTag.Rows.Add(New GridRow(pitem))
+                            tagPanel.Rows.Add(New GridRow(pitem))
                         End While
-                        row.Rows.Add(rowTag)
+                        row.Rows.Add(tagPanel)
 
                     End If
                     sqlReader2.Close()
@@ -472,7 +469,7 @@ Public Class frm_Main
     ''' Sets up the tag entry box and loads the existing tags as drop-down choices. Because of that
     ''' load, the connection must already be open.
     ''' </summary>
-    Private Sub iniTokinEditor()
+    Private Sub iniTokenEditor()
 
         Me.TokenEditor1.BackgroundStyle.Class = "DateTimeInputBackground"
         Me.TokenEditor1.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square

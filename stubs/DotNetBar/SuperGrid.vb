@@ -69,12 +69,8 @@ Namespace DevComponents.DotNetBar.SuperGrid
         End Sub
     End Class
 
-    Public Class GridTextRow
-        Public Property Text As String = ""
-    End Class
-
     Public Class GridCaption
-        Inherits GridTextRow
+        Public Property Text As String = ""
     End Class
 
     ''' <summary>
