@@ -123,14 +123,14 @@ Public Class frm_Main
                     ' table.
                     If Not sqliteDataReader.GetString(1) = "FB_Folder" Then
 
-                        Dim imgByte() As Byte, imgFile As Image = Nothing, FileInfo As FileInfo
+                        Dim imgByte() As Byte, imgFile As Image = Nothing, fi As FileInfo
                         ' A NULL Image leaves the row without a thumbnail.
                         If Not sqliteDataReader.IsDBNull(3) Then
                             imgByte = sqliteDataReader.Item(3)
                             imgFile = ByteToImage(imgByte)
                             imgFile = bitmapScaleByWidth(imgFile, 25)
                         End If
-                        FileInfo = New IO.FileInfo(sqliteDataReader.GetString(2))
+                        fi = New IO.FileInfo(sqliteDataReader.GetString(2))
 
                         Dim tempVer As String = Nothing
                         Try
@@ -148,10 +148,10 @@ Public Class frm_Main
 
                         ' Only .rvt files show their full path. Other files show their folder, and
                         ' saving joins the folder with the name in column 1 again.
-                        If FileInfo.Extension.ToLower = ".rvt" Then
-                            FamRow = {imgFile, sqliteDataReader.GetString(1), FileInfo.FullName, sqliteDataReader.GetValue(5)}
+                        If fi.Extension.ToLower = ".rvt" Then
+                            FamRow = {imgFile, sqliteDataReader.GetString(1), fi.FullName, sqliteDataReader.GetValue(5)}
                         Else
-                            FamRow = {imgFile, sqliteDataReader.GetString(1), FileInfo.DirectoryName, sqliteDataReader.GetValue(5)}
+                            FamRow = {imgFile, sqliteDataReader.GetString(1), fi.DirectoryName, sqliteDataReader.GetValue(5)}
                         End If
 
                         primaryGrid1.Rows.Add(New GridRow(FamRow))
