@@ -379,10 +379,10 @@ Public Class Form1
             For Each gRow As GridRow In superGridControl1.GetSelectedRows()
                 If TokenEditor1.SelectedTokens.Count > 0 Then
                     For Each token As EditToken In TokenEditor1.SelectedTokens
-                        Dim rowTag As String = gRow.Tag
+                        Dim rowGUID As String = gRow.Tag
                         ' Skipping existing pairs keeps repeated clicks from storing the same tag
                         ' twice on one family.
-                        If Not checkTagAlreadyAssigned(rowTag, token.Value) Then
+                        If Not checkTagAlreadyAssigned(rowGUID, token.Value) Then
 
                             ' Each inserted tag row gets its own new GUID as TagID.
                             Dim newTagID As String = Guid.NewGuid.ToString
@@ -392,7 +392,7 @@ Public Class Form1
                             command2.CommandText = sqlQuery2
                             command2.CommandType = CommandType.Text
                             command2.Connection = sqlConnection1
-                            command2.Parameters.AddWithValue("@FamilyID", rowTag)
+                            command2.Parameters.AddWithValue("@FamilyID", rowGUID)
                             command2.Parameters.AddWithValue("@Tag", token.Value)
                             command2.Parameters.AddWithValue("@TagID", newTagID)
 
